@@ -159,6 +159,7 @@ Partial Public Class F005_產品庫存報表查詢
                     Dim 寫入年度起年 As Integer
                     Dim 寫入年度迄年 As Integer
                     Dim 寫入年度 As Integer
+                    Dim 寫入年度起 As Integer
                     Dim 寫入年度迄 As Integer
                     Dim ReadString As String
 
@@ -306,6 +307,7 @@ Partial Public Class F005_產品庫存報表查詢
                     Dim 寫入年度起年 As Integer
                     Dim 寫入年度迄年 As Integer
                     Dim 寫入年度 As Integer
+                    Dim 寫入年度起 As Integer
                     Dim 寫入年度迄 As Integer
                     Dim ReadString As String
 

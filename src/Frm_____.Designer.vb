@@ -33,4 +33,5 @@ Partial Class Frm_續碼總表
         Me.ResumeLayout(False)
 
     End Sub
+    Friend F005_續碼總表 As New F005_續碼總表
 End Class
