@@ -45,6 +45,7 @@ Module PwsPrint
         CompanyFax = GetLongSet("CompanyFax", "02-87654321", 1)
         CompanyPersonInCharge = GetLongSet("CompanyMan", "", 1)
         CompanyNo = GetLongSet("CompanyNo", "12345678", 1)
+        AddressTel = CompanyAddres & " " & CompanyTe
     End Sub
 
     ''' <summary>

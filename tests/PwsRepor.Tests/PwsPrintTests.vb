@@ -4,7 +4,7 @@ Public Class PwsPrintTests
 
     <Fact>
     Public Sub CheckPath_MakesTheAccessFolderEndInOneBackslash()
-        Dim texts = MessageBoxes.Collect(
+        Dim shownLines = Shown.Run(
             Sub()
                 Assert.Equal("", CheckPath("   "))
                 Assert.Equal("\\srv\share\", CheckPath("\srv\share"))
@@ -12,7 +12,7 @@ Public Class PwsPrintTests
                 Assert.Equal("D:\data\", CheckPath("D:\\data"))
                 Assert.Equal("A:\data\", CheckPath("A:\data"))
             End Sub)
-        Assert.Equal({"路徑錯誤: A:\data"}, texts)
+        Assert.Equal({"MsgBox 路徑錯誤: A:\data"}, shownLines)
     End Sub
 
     <Fact>
@@ -22,6 +22,16 @@ Public Class PwsPrintTests
         Assert.Equal("", NoNull(New Object()))
         Assert.Equal("S001", NoNull("  S001 "))
         Assert.Equal("12.5", NoNull(12.5))
+    End Sub
+
+    <Fact>
+    Public Sub GetLongSet_ReadsTheSettingRowOrGivesTheDefault()
+        Connect("範例印刷")
+        Empty("系統選項設定")
+        Execute("INSERT INTO 系統選項設定 (名稱, 值, 備用) VALUES (@p0, @p1, @p2)", "CompanyTel", "值", "02-12345678")
+        Assert.Equal("02-87654321", GetLongSet("CompanyFax", "02-87654321", 1))
+        Assert.Equal("02-12345678", GetLongSet("CompanyTel", "", 1))
+        Assert.Equal("值", GetLongSet("CompanyTel", "", 0))
     End Sub
 
 End Class

@@ -1,0 +1,28 @@
+-- Schema of the Printworks database: the tables and columns that PwsRepor reads.
+CREATE TABLE 系統選項設定 (名稱 NVARCHAR(50), 值 NVARCHAR(255), 備用 NVARCHAR(255));
+CREATE TABLE EL1 (EL10 NVARCHAR(20), EL11 NVARCHAR(20));
+CREATE TABLE EL11 (EL110 NVARCHAR(20), EL111 NVARCHAR(20), EL112 NVARCHAR(50), BeforePrint INT, MountPaper INT, Cutting INT, Paper INT, Pest INT, binding INT);
+CREATE TABLE EL12 (EL120 NVARCHAR(20), EL121 NVARCHAR(50), EL127 NVARCHAR(20), EL1210 NVARCHAR(50), 客戶全銜 NVARCHAR(100));
+CREATE TABLE EL12B (EL12B0 NVARCHAR(20), 送貨名稱 NVARCHAR(50), EL12B2 NVARCHAR(50), EL12B3 NVARCHAR(50), EL12B5 NVARCHAR(255));
+CREATE TABLE EL17 (EL170 NVARCHAR(20), EL171 NVARCHAR(50), 跨部門 NVARCHAR(50));
+CREATE TABLE EL17A (EL17A0 NVARCHAR(20), EL17A2 NVARCHAR(50), EL17A13 NVARCHAR(50));
+CREATE TABLE pellenor_1 (a0 INT, 自訂送貨 NVARCHAR(255));
+CREATE TABLE 銷貨管理主表 (單據編號 NVARCHAR(20), 單據日期 DATETIME, 客戶 NVARCHAR(50), 業務 NVARCHAR(50), 業務別 NVARCHAR(20), 送貨地點 NVARCHAR(50), 合計金額 FLOAT, 稅額 FLOAT, 應收金額 FLOAT);
+CREATE TABLE 銷貨管理明細 (單據編號 NVARCHAR(20), 印件編號 NVARCHAR(20), 品號 NVARCHAR(20), 品名 NVARCHAR(100), 請款數量 FLOAT, 單價 FLOAT, 小計 FLOAT, 合計金額 FLOAT);
+CREATE TABLE 採購管理主表 (單據編號 NVARCHAR(20), 單據日期 DATETIME, 單位 NVARCHAR(50), 業務別 NVARCHAR(20));
+CREATE TABLE 採購管理明細 (單據編號 NVARCHAR(20), 品號 NVARCHAR(20), 品名 NVARCHAR(100), 數量 FLOAT, 單價 FLOAT, 金額 FLOAT);
+CREATE TABLE 加工管理主表 (單據編號 NVARCHAR(20), 單據日期 DATETIME, 單位 NVARCHAR(50), 業務別 NVARCHAR(20));
+CREATE TABLE 加工管理明細 (單據編號 NVARCHAR(20), 品號 NVARCHAR(20), 品名 NVARCHAR(100), 數量 FLOAT, 單價 FLOAT, 金額 FLOAT);
+CREATE TABLE 其他管理主表 (單據編號 NVARCHAR(20), 單據日期 DATETIME, 單位 NVARCHAR(50), 庫存增減 NVARCHAR(10));
+CREATE TABLE 其他管理明細 (單據編號 NVARCHAR(20), 品號 NVARCHAR(20), 摘要 NVARCHAR(100), 數量 FLOAT, 單價 FLOAT, 金額 FLOAT);
+CREATE TABLE 其他管理明細進貨 (單據年月 NVARCHAR(6), 摘要 NVARCHAR(100), 數量 FLOAT);
+CREATE TABLE 印件名稱分類 (印件分類名稱 NVARCHAR(100), 順序 INT);
+CREATE TABLE D005_ProductManager (ProductNo NVARCHAR(20), ProductType NVARCHAR(20), ProductName NVARCHAR(100), CustomerName NVARCHAR(50), MaterialCode NVARCHAR(20), StockSurplusQuantity FLOAT, KeepsStockRack NVARCHAR(20));
+CREATE TABLE D006_ProductStock_Main (ProductStockNo NVARCHAR(20), CreateDate DATETIME, StockType NVARCHAR(10), Explain NVARCHAR(100));
+CREATE TABLE D006_ProductStock_Details (ProductStockNo NVARCHAR(20), MaterielNo NVARCHAR(20), Pname NVARCHAR(100), Amount FLOAT, Unit NVARCHAR(10), UnitPrice FLOAT, StockPlace NVARCHAR(20), Explain NVARCHAR(100));
+CREATE TABLE D010_PurchaseManagement_Main (PurchaseNo NVARCHAR(20), CreateDate DATETIME, FactoryName NVARCHAR(50));
+CREATE TABLE D010_PurchaseManagement_Details (PurchaseNo NVARCHAR(20), MaterialNo NVARCHAR(20), MaterialName NVARCHAR(100), Specification NVARCHAR(100), Quantity FLOAT, Unit NVARCHAR(10), UnitPrice FLOAT, SubTotal FLOAT, InventoryQuantity FLOAT);
+CREATE TABLE D011_PurchaseControl_Main (PurchaseControlNo NVARCHAR(20), PurchaseControlDate DATETIME, CreateDate DATETIME, PayingUpMonth NVARCHAR(6), FactoryName NVARCHAR(50), SumTtotal FLOAT, TaxAmount FLOAT, SumPayable FLOAT, ReversesRemainingSum FLOAT);
+CREATE TABLE D011_PurchaseControl_Details (PurchaseControlNo NVARCHAR(20), ItemNo INT, MaterialNo NVARCHAR(20), MaterialName NVARCHAR(100), Quantity FLOAT, Unit NVARCHAR(10), UnitPrice FLOAT, SubTotal FLOAT, Explain NVARCHAR(100));
+CREATE TABLE D013_ProducesGoodsManagement_Main (DeliveryNo NVARCHAR(20), PCreateDate DATETIME, CusotmerName NVARCHAR(50));
+CREATE TABLE D013_ProducesGoodsManagement_Details (DeliveryNo NVARCHAR(20), ProductName NVARCHAR(100), ApplyQuantity FLOAT, UnitPrice FLOAT, SubTotal FLOAT);
