@@ -29,11 +29,9 @@ Partial Public Class F003_進貨報表查詢
         Dim DataTable1 As New DataTable("採購明細報表")
         Dim Column1 As DataColumn
 
-        ' 採購單號 is non-null and unique, so each document number may fill only one row. A repeat
-        ' raises ConstraintException, which the Catch below reports, and then no report opens.
+        ' 採購單號 is non-null. A document fills one row for each of its lines.
         Column1 = DataTable1.Columns.Add("採購單號", Type.GetType("System.String"))
         Column1.AllowDBNull = False
-        Column1.Unique = True
         DataTable1.Columns.Add("客戶", Type.GetType("System.String"))
         DataTable1.Columns.Add("品號", Type.GetType("System.String"))
         DataTable1.Columns.Add("品名", Type.GetType("System.String"))

@@ -35,11 +35,9 @@ Partial Public Class F004_銷貨報表查詢
         Dim DataTable1 As New DataTable("銷貨明細報表")
         Dim Column1 As DataColumn
 
-        ' 銷貨單號 is non-null and unique, so each sales number may fill only one row. A repeat raises
-        ' ConstraintException, which the Catch below reports.
+        ' 銷貨單號 is non-null. A document fills one row for each of its lines.
         Column1 = DataTable1.Columns.Add("銷貨單號", Type.GetType("System.String"))
         Column1.AllowDBNull = False
-        Column1.Unique = True
         DataTable1.Columns.Add("客戶", Type.GetType("System.String"))
         DataTable1.Columns.Add("品號", Type.GetType("System.String"))
         DataTable1.Columns.Add("品名", Type.GetType("System.String"))
@@ -142,6 +140,37 @@ Partial Public Class F004_銷貨報表查詢
             ' Connection, query and constraint failures all end in this single message, and no
             ' report opens.
             MsgBox(ex.Message & "/載入資料。")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the name (EL121) of the customer whose code (EL120) is typed, the name that
+    ''' 銷貨管理主表.客戶 holds and the query filters on. An unknown code leaves the label empty.
+    ''' </summary>
+    Private Sub F004_客戶代號Text_TextChanged(sender As Object, e As EventArgs) Handles F004_客戶代號Text.TextChanged
+        Dim SQ As String = "Select EL12.EL121 From EL12 Where (EL12.EL120 = @Code)"
+
+        Try
+            If SqlVerFlag Then
+                Using CON1 As New SqlConnection(PwsSourceString)
+                    CON1.Open()
+                    Dim Cmd As New SqlCommand(SQ, CON1)
+                    Cmd.Parameters.AddWithValue("@Code", F004_客戶代號Text.Text.Trim)
+                    F004_客戶名稱Label.Text = NoNull(Cmd.ExecuteScalar())
+                End Using
+            Else
+                Dim DBcn As New OleDb.OleDbConnectionStringBuilder
+                DBcn.Provider = "Microsoft.Jet.OLEDB.4.0"
+                DBcn.DataSource = PwsSourceString
+                Using CON1 As New OleDb.OleDbConnection(DBcn.ConnectionString)
+                    CON1.Open()
+                    Dim Cmd As New OleDb.OleDbCommand(SQ, CON1)
+                    Cmd.Parameters.AddWithValue("@Code", F004_客戶代號Text.Text.Trim)
+                    F004_客戶名稱Label.Text = NoNull(Cmd.ExecuteScalar())
+                End Using
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Class

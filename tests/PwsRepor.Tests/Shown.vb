@@ -39,7 +39,7 @@ Public Module Shown
             write("Parameter " & pair.Key & "=" & CStr(pair.Value))
         Next
         For Each row As DataRow In CType(report.DataSource, DataTable).Rows
-            write("Row " & String.Join("|", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & Convert.ToString(row(c)))))
+            write("Row " & String.Join("|", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & If(TypeOf row(c) Is Date, CDate(row(c)).ToString("yyyy-MM-dd"), Convert.ToString(row(c), Globalization.CultureInfo.InvariantCulture)))))
         Next
     End Sub
 
@@ -49,6 +49,18 @@ Public Module Shown
         Using Watch(AddressOf lines.Add)
             stepToRun()
         End Using
+        Return lines
+    End Function
+
+    ''' <summary>
+    ''' Runs a step of the program that opens the modeless report viewer, and returns what it showed
+    ''' and what the viewer shows; the viewer is then closed.
+    ''' </summary>
+    Public Function RunToViewer(ByVal stepToRun As Action) As List(Of String)
+        Dim lines As List(Of String) = Run(stepToRun)
+        Dim viewer = Global.PwsRepor.My.MyProject.Forms.CrystalReportContinueCodeTable
+        If viewer.CrystalReportViewer1.ReportSource IsNot Nothing Then Describe(CType(viewer.CrystalReportViewer1.ReportSource, ReportDocument), AddressOf lines.Add)
+        viewer.Close()
         Return lines
     End Function
 
