@@ -31,8 +31,7 @@ Partial Public Class F005_產品庫存報表查詢
     End Sub
 
     ''' <summary>
-    ''' Adds one row per query row. 年月 is unique, so two categories in the same month raise
-    ''' ConstraintException, which the Catch below reports.
+    ''' Adds one row per query row: a month and category with its quantity.
     ''' </summary>
     Private Sub 產出印件數量分類統計表(ByVal 查詢起月 As String, ByVal 查詢迄月 As String)
         Dim sqlstr As String
@@ -40,11 +39,9 @@ Partial Public Class F005_產品庫存報表查詢
         Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件數量分類統計")
         Dim Column1 As DataColumn
-        Dim sb As New System.Data.OleDb.OleDbConnectionStringBuilder
 
         Column1 = DataTable1.Columns.Add("年月", Type.GetType("System.String"))
         Column1.AllowDBNull = False
-        Column1.Unique = True
         DataTable1.Columns.Add("印件名稱", Type.GetType("System.String"))
         DataTable1.Columns.Add("數量", Type.GetType("System.Double"))
 
@@ -132,7 +129,6 @@ Partial Public Class F005_產品庫存報表查詢
         Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件年度彙總表")
         Dim Column1 As DataColumn
-        Dim sb As New System.Data.OleDb.OleDbConnectionStringBuilder
 
         Column1 = DataTable1.Columns.Add("年度", Type.GetType("System.String"))
         Column1.AllowDBNull = False
@@ -143,7 +139,7 @@ Partial Public Class F005_產品庫存報表查詢
         For 印件項次 = 1 To 印件種類
 
             DataTable1.Columns.Add("印件名稱" & 印件項次, Type.GetType("System.String"))
-            DataTable1.Columns.Add("數量" & 印件項次, Type.GetType("System.Double"))
+            DataTable1.Columns.Add("數量" & 印件項次, Type.GetType("System.Double")).DefaultValue = 0
 
         Next
 
@@ -196,10 +192,9 @@ Partial Public Class F005_產品庫存報表查詢
 
                     All_DataAry2Reset()
                     dr_count = DataTable1.Rows.Count
-                    DataTable1.Rows.Add()
-                    ' 動態日期起 is a string, so + converts it to a number. Example: "2013" + 1911 - 1
-                    ' = 3923 is written to 年度.
-                    DataTable1.Rows(dr_count).Item("年度") = 動態日期起 + 1911 - 1
+                    DataTable1.Rows.Add(動態日期起)
+                    ' 動態日期起 already holds the year queried, 1911 added. Example: "10203" gives 2013.
+                    DataTable1.Rows(dr_count).Item("年度") = 動態日期起
 
 
                     ' The same-year path applies when both inputs share the same leading year
@@ -342,9 +337,8 @@ Partial Public Class F005_產品庫存報表查詢
 
                     All_DataAry2Reset()
                     dr_count = DataTable1.Rows.Count
-                    DataTable1.Rows.Add()
-                    ' Same string-to-number conversion as the SQL path: "2013" gives 3923.
-                    DataTable1.Rows(dr_count).Item("年度") = 動態日期起 + 1911 - 1
+                    DataTable1.Rows.Add(動態日期起)
+                    DataTable1.Rows(dr_count).Item("年度") = 動態日期起
 
 
                     If 動態日期迄 = 動態日期起 Then
@@ -442,8 +436,8 @@ Partial Public Class F005_產品庫存報表查詢
     End Sub
 
     ''' <summary>
-    ''' Adds one table row per query row, not per month. 年月 is unique, so two rows for the same
-    ''' month raise ConstraintException, which the Catch reports.
+    ''' Adds one table row per month. Rows come in month order, and each category read fills its
+    ''' slot in its month's row.
     ''' </summary>
     Private Sub 續碼總表(ByVal 查詢起月 As String, ByVal 查詢迄月 As String)
         Dim sqlstr As String
@@ -453,7 +447,6 @@ Partial Public Class F005_產品庫存報表查詢
         Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件彙總表")
         Dim Column1 As DataColumn
-        Dim sb As New System.Data.OleDb.OleDbConnectionStringBuilder
 
         Column1 = DataTable1.Columns.Add("年月", Type.GetType("System.String"))
         Column1.AllowDBNull = False
@@ -462,7 +455,7 @@ Partial Public Class F005_產品庫存報表查詢
         For 印件項次 = 1 To 印件種類
 
             DataTable1.Columns.Add("印件名稱" & 印件項次, Type.GetType("System.String"))
-            DataTable1.Columns.Add("數量" & 印件項次, Type.GetType("System.Double"))
+            DataTable1.Columns.Add("數量" & 印件項次, Type.GetType("System.Double")).DefaultValue = 0
 
         Next
 
@@ -502,20 +495,16 @@ Partial Public Class F005_產品庫存報表查詢
                         All_DataAry2Reset()
 
                         dr_count = DataTable1.Rows.Count
-                        DataTable1.Rows.Add()
+                        If dr_count > 0 AndAlso DataTable1.Rows(dr_count - 1).Item("年月") = NoNull(F001ds.Item("單據年月")) Then dr_count -= 1 Else DataTable1.Rows.Add(F001ds.Item("單據年月"))
 
                         DataTable1.Rows(dr_count).Item("年月") = F001ds.Item("單據年月")
-                        ' 印件項次 is both the loop counter and the slot returned by Get_Print_Order.
-                        ' Assigning it inside the loop moves the counter, so the number of passes
-                        ' depends on the slot returned.
-                        For 印件項次 = 1 To 印件種類
+                        ' 印件項次 is the slot returned by Get_Print_Order.
                             動態日期 = CInt(F001ds.Item("單據年月"))
                             ReadString = F001ds.Item("摘要")
                             印件項次 = Get_Print_Order(ReadString)
                             DataTable1.Rows(dr_count).Item("印件名稱" & 印件項次) = F001ds.Item("摘要")
                             DataTable1.Rows(dr_count).Item("數量" & 印件項次) = F001ds.Item("數量") + CDbl(DataTable1.Rows(dr_count).Item("數量" & 印件項次))
                             AA_Array(1) = ReadString
-                        Next
 
                         Resortlater()     '印件名稱排序
                         Fix_DataTable2()
@@ -563,19 +552,17 @@ Partial Public Class F005_產品庫存報表查詢
                         All_DataAry2Reset()
 
                         dr_count = DataTable1.Rows.Count
-                        DataTable1.Rows.Add()
+                        If dr_count > 0 AndAlso DataTable1.Rows(dr_count - 1).Item("年月") = CStr(CInt(F001ds.Item("單據年月"))) Then dr_count -= 1 Else DataTable1.Rows.Add(CInt(F001ds.Item("單據年月")))
 
                         ' The Access path stores CInt of the month, so leading zeros drop: "09912"
                         ' becomes "9912". The SQL path stores the value as read.
                         DataTable1.Rows(dr_count).Item("年月") = CInt(F001ds.Item("單據年月"))
-                        For 印件項次 = 1 To 印件種類
                             動態日期 = CInt(F001ds.Item("單據年月"))
                             ReadString = F001ds.Item("摘要")
                             印件項次 = Get_Print_Order(ReadString)
                             DataTable1.Rows(dr_count).Item("印件名稱" & 印件項次) = F001ds.Item("摘要")
                             DataTable1.Rows(dr_count).Item("數量" & 印件項次) = F001ds.Item("數量") + CDbl(DataTable1.Rows(dr_count).Item("數量" & 印件項次))
                             AA_Array(1) = ReadString
-                        Next
 
                         Resortlater()     '印件名稱排序
                         Fix_DataTable2()

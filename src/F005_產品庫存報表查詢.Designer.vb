@@ -38,7 +38,7 @@ Partial Class F005_產品庫存報表查詢
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
-        Me.MenuStrip1.Size = New System.Drawing.Size(460, 24)
+        Me.MenuStrip1.Size = New System.Drawing.Size(580, 24)
         Me.MenuStrip1.TabIndex = 0
         '
         'ToolStripMenuItem1
@@ -87,7 +87,7 @@ Partial Class F005_產品庫存報表查詢
         'F005_產品庫存報表查詢
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
-        Me.ClientSize = New System.Drawing.Size(460, 120)
+        Me.ClientSize = New System.Drawing.Size(580, 120)
         Me.Controls.Add(Me.F005_查詢迄日Text)
         Me.Controls.Add(Me.F005_查詢起日Text)
         Me.Controls.Add(Me.F005_查詢迄年月Text)
