@@ -40,3 +40,32 @@ INSERT INTO 其他管理明細進貨 (單據年月, 摘要, 數量) VALUES
   ('202601', '型錄', 100), ('202601', '名片', 500), ('202601', '型錄', 20),
   ('202602', '海報', 50), ('202602', '名片', 300),
   ('202603', '型錄', 80), ('202603', '海報', 40);
+INSERT INTO EL11 (EL110, EL111, EL112) VALUES ('F01', '甲', '甲紙業'), ('F02', '乙', '乙紙業');
+INSERT INTO D010_PurchaseManagement_Main (PurchaseNo, CreateDate, FactoryName) VALUES
+  ('PO001', '2026-01-05', '甲紙業'), ('PO002', '2026-01-12', '乙紙業'), ('PO003', '2026-01-20', '甲紙業'), ('PO004', '2026-02-03', '乙紙業');
+INSERT INTO D010_PurchaseManagement_Details (PurchaseNo, MaterialNo, MaterialName, Specification, Quantity, Unit, UnitPrice, SubTotal, InventoryQuantity) VALUES
+  ('PO001', 'M-01', '銅版紙', '80g', 1000, '張', 2, 2000, 1000), ('PO001', 'M-02', '模造紙', '70g', 500, '張', 1.5, 750, 200),
+  ('PO002', 'M-03', '牛皮紙', '100g', 300, '張', 3, 900, 0), ('PO002', 'M-01', '銅版紙', '80g', 200, '張', 2, 400, 200),
+  ('PO003', 'M-02', '模造紙', '70g', 400, '張', 1.5, 600, 400), ('PO003', 'M-03', '牛皮紙', '100g', 100, '張', 3, 300, 100),
+  ('PO004', 'M-01', '銅版紙', '80g', 50, '張', 2, 100, 0), ('PO004', 'M-02', '模造紙', '70g', 60, '張', 1.5, 90, 0);
+INSERT INTO D011_PurchaseControl_Main (PurchaseControlNo, PurchaseControlDate, CreateDate, PayingUpMonth, FactoryName, SumTtotal, TaxAmount, SumPayable, ReversesRemainingSum) VALUES
+  ('RC001', '2026-01-06', '2026-01-06', '202601', '甲紙業', 2750, 137.5, 2887.5, 0),
+  ('RC002', '2026-01-14', '2026-01-14', '202601', '乙紙業', 400, 20, 420, 420),
+  ('RC003', '2026-02-04', '2026-02-04', '202602', '甲紙業', 600, 30, 630, 300);
+INSERT INTO D011_PurchaseControl_Details (PurchaseControlNo, ItemNo, MaterialNo, MaterialName, Quantity, Unit, UnitPrice, SubTotal, Explain) VALUES
+  ('RC001', 1, 'M-01', '銅版紙', 1000, '張', 2, 2000, ''), ('RC001', 2, 'M-02', '模造紙', 500, '張', 1.5, 750, ''),
+  ('RC002', 1, 'M-01', '銅版紙', 200, '張', 2, 400, ''),
+  ('RC003', 1, 'M-02', '模造紙', 400, '張', 1.5, 600, '');
+INSERT INTO D013_ProducesGoodsManagement_Main (DeliveryNo, PCreateDate, CusotmerName) VALUES
+  ('D001', '2026-01-07', '客戶甲'), ('D002', '2026-01-18', '客戶乙'), ('D003', '2026-02-09', '客戶甲');
+INSERT INTO D013_ProducesGoodsManagement_Details (DeliveryNo, ProductName, ApplyQuantity, UnitPrice, SubTotal) VALUES
+  ('D001', '型錄', 100, 5, 500), ('D001', '海報', 50, 10, 500), ('D002', '傳單', 400, 1, 400), ('D002', '信封', 200, 2, 400), ('D003', '貼紙', 100, 2, 200);
+INSERT INTO D006_ProductStock_Main (ProductStockNo, CreateDate, StockType, Explain) VALUES
+  ('ST001', '2026-01-04', '入庫', '生產入庫'), ('ST002', '2026-01-10', '出庫', '出貨'), ('ST003', '2026-01-15', '退貨', '客戶退回'), ('ST004', '2026-01-25', '報廢', '損壞');
+INSERT INTO D006_ProductStock_Details (ProductStockNo, MaterielNo, Pname, Amount, Unit, UnitPrice, StockPlace, Explain) VALUES
+  ('ST001', 'G-01', '型錄', 500, '本', 5, 'A1', ''), ('ST001', 'G-02', '海報', 200, '張', 10, 'A2', ''),
+  ('ST002', 'G-01', '型錄', 100, '本', 5, 'A1', ''), ('ST002', 'G-02', '海報', 50, '張', 10, 'A2', ''),
+  ('ST003', 'G-01', '型錄', 10, '本', 5, 'A1', ''), ('ST004', 'G-03', '名片', 20, '盒', 2, 'B1', '');
+INSERT INTO D005_ProductManager (ProductNo, ProductType, ProductName, CustomerName, MaterialCode, StockSurplusQuantity, KeepsStockRack) VALUES
+  ('G-01', '成品', '型錄', '客戶甲', 'C-100', 410, 'A1'), ('G-02', '成品', '海報', '客戶甲', 'C-200', 150, 'A2'),
+  ('G-03', '成品', '名片', '客戶乙', 'C-300', 0, 'B1'), ('G-04', '成品', '傳單', '客戶乙', 'C-400', 30, 'B2');
