@@ -40,7 +40,7 @@ INSERT INTO 其他管理明細進貨 (單據年月, 摘要, 數量) VALUES
   ('202601', '型錄', 100), ('202601', '名片', 500), ('202601', '型錄', 20),
   ('202602', '海報', 50), ('202602', '名片', 300),
   ('202603', '型錄', 80), ('202603', '海報', 40);
-INSERT INTO EL11 (EL110, EL111, EL112) VALUES ('F01', '甲', '甲紙業'), ('F02', '乙', '乙紙業');
+INSERT INTO EL11 (EL110, EL111, EL112) VALUES ('F01', '甲', '甲紙業'), ('F02', '乙', '乙紙業'), ('F03', '丙', '丙加工'), ('F04', '丁', '丁加工');
 INSERT INTO D010_PurchaseManagement_Main (PurchaseNo, CreateDate, FactoryName) VALUES
   ('PO001', '2026-01-05', '甲紙業'), ('PO002', '2026-01-12', '乙紙業'), ('PO003', '2026-01-20', '甲紙業'), ('PO004', '2026-02-03', '乙紙業');
 INSERT INTO D010_PurchaseManagement_Details (PurchaseNo, MaterialNo, MaterialName, Specification, Quantity, Unit, UnitPrice, SubTotal, InventoryQuantity) VALUES

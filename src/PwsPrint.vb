@@ -563,9 +563,10 @@ Module PwsPrint
 
     ''' <summary>
     ''' If Ds already holds a table named TabName, Fill adds rows to it rather than replacing it.
-    ''' The 120-second timeout allows long report queries. Exceptions reach the caller.
+    ''' The 120-second timeout allows long report queries. Exceptions reach the caller. Params, when
+    ''' given, are the query's parameters in the order that they stand in St.
     ''' </summary>
-    Public Function GetDataTable(ByVal St As String, ByVal Ds As DataSet, ByVal TabName As String) As DataTable
+    Public Function GetDataTable(ByVal St As String, ByVal Ds As DataSet, ByVal TabName As String, Optional ByVal Params As Dictionary(Of String, Object) = Nothing) As DataTable
 
         If SqlVerFlag Then
 
@@ -573,6 +574,9 @@ Module PwsPrint
                 Con.Open()
 
                 Dim DAP1 As New SqlDataAdapter(St, Con)
+                For Each P As KeyValuePair(Of String, Object) In If(Params, New Dictionary(Of String, Object))
+                    DAP1.SelectCommand.Parameters.AddWithValue(P.Key, P.Value)
+                Next
 
                 DAP1.SelectCommand.CommandTimeout = 120
                 DAP1.Fill(Ds, TabName)
@@ -588,6 +592,9 @@ Module PwsPrint
             Using Con As OleDbConnection = New OleDbConnection(scb.ConnectionString)
                 Con.Open()
                 Dim DAP1 As New OleDbDataAdapter(St, Con)
+                For Each P As KeyValuePair(Of String, Object) In If(Params, New Dictionary(Of String, Object))
+                    DAP1.SelectCommand.Parameters.AddWithValue(P.Key, P.Value)
+                Next
                 DAP1.SelectCommand.CommandTimeout = 120
                 DAP1.Fill(Ds, TabName)
                 DAP1.Dispose()

@@ -78,3 +78,19 @@ End Class
 Public Class F005_續碼總表
     Inherits ReportDocument
 End Class
+
+Public Class F010_收款沖銷明細表
+    Inherits ReportDocument
+End Class
+
+Public Class F014_未付款明細表
+    Inherits ReportDocument
+End Class
+
+Public Class F018_廠商加工明細表
+    Inherits ReportDocument
+End Class
+
+Public Class F019_業績排名表
+    Inherits ReportDocument
+End Class
