@@ -58,8 +58,8 @@ INSERT INTO D011_PurchaseControl_Details (PurchaseControlNo, ItemNo, MaterialNo,
   ('RC003', 1, 'M-02', '模造紙', 400, '張', 1.5, 600, '');
 INSERT INTO D013_ProducesGoodsManagement_Main (DeliveryNo, PCreateDate, CusotmerName) VALUES
   ('D001', '2026-01-07', '客戶甲'), ('D002', '2026-01-18', '客戶乙'), ('D003', '2026-02-09', '客戶甲');
-INSERT INTO D013_ProducesGoodsManagement_Details (DeliveryNo, ProductName, ApplyQuantity, UnitPrice, SubTotal) VALUES
-  ('D001', '型錄', 100, 5, 500), ('D001', '海報', 50, 10, 500), ('D002', '傳單', 400, 1, 400), ('D002', '信封', 200, 2, 400), ('D003', '貼紙', 100, 2, 200);
+INSERT INTO D013_ProducesGoodsManagement_Details (DeliveryNo, ProductName, ApplyQuantity, Unit, UnitPrice, SubTotal) VALUES
+  ('D001', '型錄', 100, '本', 5, 500), ('D001', '海報', 50, '張', 10, 500), ('D002', '傳單', 400, '張', 1, 400), ('D002', '信封', 200, '個', 2, 400), ('D003', '貼紙', 100, '張', 2, 200);
 INSERT INTO D006_ProductStock_Main (ProductStockNo, CreateDate, StockType, Explain) VALUES
   ('ST001', '2026-01-04', '入庫', '生產入庫'), ('ST002', '2026-01-10', '出庫', '出貨'), ('ST003', '2026-01-15', '退貨', '客戶退回'), ('ST004', '2026-01-25', '報廢', '損壞');
 INSERT INTO D006_ProductStock_Details (ProductStockNo, MaterielNo, Pname, Amount, Unit, UnitPrice, StockPlace, Explain) VALUES

@@ -44,19 +44,19 @@ Partial Public Class F003_進貨報表查詢
         DataTable1.Columns.Add("公司名稱", Type.GetType("System.String"))
 
 
-        ' UNION removes rows that are identical in every selected column. ORDER BY sorts the
-        ' combined result by the alias 單據日期. The third branch fixes 業務別 to '成品採購' and takes 品名
-        ' from the detail 摘要.
+        ' UNION ALL keeps every line, even two identical lines of one document. ORDER BY sorts
+        ' the combined result by the alias 單據日期. The third branch fixes 業務別 to '成品採購' and takes
+        ' 品名 from the detail 摘要.
         sqlstr = "SELECT   TOP (100) PERCENT  採購管理主表.單據編號 AS 採購單號, 採購管理主表.單位 as 客戶, 採購管理明細.品號, 採購管理明細.品名, " _
         & "採購管理明細.數量, 採購管理明細.單價, 採購管理明細.金額, 採購管理主表.單據日期, '成品採購' as 摘要, 採購管理主表.業務別 " _
         & "FROM  採購管理主表 INNER JOIN  採購管理明細  ON 採購管理主表.單據編號 = 採購管理明細.單據編號  " _
         & "WHERE  (採購管理主表.單據日期 BETWEEN @StartDate1 AND @EndDate1) AND (採購管理主表.業務別 = '成品採購') " _
-        & "UNION " _
+        & "UNION ALL " _
         & "SELECT  TOP (100) PERCENT 加工管理主表.單據編號 AS 採購單號, 加工管理主表.單位 as 客戶, 加工管理明細.品號, 加工管理明細.品名, " _
         & "加工管理明細.數量, 加工管理明細.單價, 加工管理明細.金額, 加工管理主表.單據日期, '外加工採購' as 摘要, 加工管理主表.業務別 " _
         & "FROM  加工管理主表 INNER JOIN  加工管理明細 ON 加工管理主表.單據編號 = 加工管理明細.單據編號  " _
         & "WHERE  (加工管理主表.單據日期 BETWEEN @StartDate2 AND @EndDate2) AND (加工管理主表.業務別 = '外加工採購') " _
-        & "UNION " _
+        & "UNION ALL " _
         & "SELECT  其他管理主表.單據編號 AS 採購單號, 其他管理主表.單位 as 客戶, 其他管理明細.品號, 其他管理明細.摘要 as 品名, " _
         & "其他管理明細.數量, 其他管理明細.單價, 其他管理明細.金額, 其他管理主表.單據日期, '其他庫存增加' as 摘要, '成品採購' as 業務別 " _
         & "FROM  其他管理主表  INNER JOIN  其他管理明細 ON 其他管理主表.單據編號 = 其他管理明細.單據編號  " _

@@ -5,8 +5,8 @@ Imports System.Data.OleDb
 Partial Public Class F004_銷貨報表查詢
 
     ''' <summary>
-    ''' Reads the date range and the customer code box. An empty code box gives "ALL", but the query
-    ''' below takes its customer filter from F004_客戶名稱Label instead.
+    ''' Reads the date range and the customer code box. An empty code box gives "ALL", which lists
+    ''' every customer; a code lists the customer that F004_客戶名稱Label names.
     ''' </summary>
     Private Sub Command001_Click(sender As Object, e As EventArgs) Handles Command001.Click
 
@@ -21,14 +21,15 @@ Partial Public Class F004_銷貨報表查詢
             客戶代碼 = "ALL"
         End If
 
-        F004_銷貨明細表(查詢起日, 查詢迄日)
+        F004_銷貨明細表(查詢起日, 查詢迄日, 客戶代碼)
 
 
     End Sub
     ''' <summary>
-    ''' Builds the sales detail table for one customer within a date range.
+    ''' Builds the sales detail table for one customer, or for all with 客戶代碼 "ALL", within a date
+    ''' range.
     ''' </summary>
-    Private Sub F004_銷貨明細表(ByVal 查詢起日 As String, ByVal 查詢迄日 As String)
+    Private Sub F004_銷貨明細表(ByVal 查詢起日 As String, ByVal 查詢迄日 As String, ByVal 客戶代碼 As String)
         Dim sqlstr As String
         Dim 合計 As Double
         Dim 資料行數 As Integer
@@ -53,11 +54,11 @@ Partial Public Class F004_銷貨報表查詢
 
         ' Quantity comes from 請款數量 and amount from 合計金額. 稅額 and 總額 come from the master table, so
         ' every detail line of one document carries the same tax and total. Only rows whose 客戶
-        ' equals @Customer are returned.
+        ' equals @Customer are returned, unless @CustomerCode is ALL.
         sqlstr = "SELECT TOP (100) PERCENT 銷貨管理主表.單據編號 AS 銷貨單號, 銷貨管理主表.客戶, 銷貨管理明細.品號, 銷貨管理明細.品名, " _
                 & "銷貨管理明細.請款數量 AS 數量, 銷貨管理明細.單價, 銷貨管理明細.合計金額 AS 金額, 銷貨管理主表.稅額 AS 稅額, 銷貨管理主表.應收金額 AS 總額, 銷貨管理主表.單據日期, 銷貨管理主表.業務別 AS 摘要 " _
                 & "FROM 銷貨管理主表  INNER JOIN 銷貨管理明細  ON 銷貨管理主表.單據編號 = 銷貨管理明細.單據編號 " _
-                & "WHERE(銷貨管理主表.單據日期 BETWEEN @StartDate AND @EndDate) AND 銷貨管理主表.客戶 = @Customer " _
+                & "WHERE(銷貨管理主表.單據日期 BETWEEN @StartDate AND @EndDate) AND (@CustomerCode = 'ALL' OR 銷貨管理主表.客戶 = @Customer) " _
                 & "ORDER BY 單據日期"
 
         Try
@@ -67,8 +68,9 @@ Partial Public Class F004_銷貨報表查詢
                     Dim sqlcom As New SqlCommand(sqlstr, Sqlcon)
                     sqlcom.Parameters.AddWithValue("@StartDate", 查詢起日)
                     sqlcom.Parameters.AddWithValue("@EndDate", 查詢迄日)
-                    ' The customer filter is the label text, not the code typed into
+                    ' The customer filter is the label text, the name of the code typed into
                     ' F004_客戶代號Text.
+                    sqlcom.Parameters.AddWithValue("@CustomerCode", 客戶代碼)
                     sqlcom.Parameters.AddWithValue("@Customer", F004_客戶名稱Label.Text)
                     sqlcom.ExecuteNonQuery()
                     Dim F001ds As SqlDataReader = sqlcom.ExecuteReader()
@@ -103,9 +105,10 @@ Partial Public Class F004_銷貨報表查詢
                     Sqlcon.Open()
                     Dim sqlcom As New OleDb.OleDbCommand(sqlstr, Sqlcon)
                     ' OleDb binds by position, so these must stay in the order @StartDate,
-                    ' @EndDate, @Customer used in sqlstr.
+                    ' @EndDate, @CustomerCode, @Customer used in sqlstr.
                     sqlcom.Parameters.AddWithValue("@StartDate", 查詢起日)
                     sqlcom.Parameters.AddWithValue("@EndDate", 查詢迄日)
+                    sqlcom.Parameters.AddWithValue("@CustomerCode", 客戶代碼)
                     sqlcom.Parameters.AddWithValue("@Customer", F004_客戶名稱Label.Text)
                     sqlcom.ExecuteNonQuery()
                     Dim F001ds As OleDb.OleDbDataReader = sqlcom.ExecuteReader()

@@ -205,12 +205,12 @@ Partial Public Class F005_產品庫存報表查詢
 
                         順序 = 1
                         寫入迄月 = CInt(temp迄) Mod 100
-                        ' 寫入年度 is 0 here, so the start month is always "01" and the start month
-                        ' typed by the user is not used. Example: end "10206" gives the range
-                        ' '201301' to '201306', compared as strings.
+                        ' The range runs from the start month to the end month typed, in the year
+                        ' queried. Example: "10203" to "10206" gives '201303' to '201306', compared
+                        ' as strings.
                         sqlstr = "SELECT  * " _
                                 & "FROM  印件名稱分類 INNER JOIN 其他管理明細進貨  ON 印件名稱分類.印件分類名稱 = 其他管理明細進貨.摘要 " _
-                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & 動態日期起 & Format((寫入年度 \ 12) + 1, "00") & "' AND '" & 動態日期起 & Format(寫入迄月, "00") & "'  " _
+                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & 動態日期起 & Format(CInt(temp起) Mod 100, "00") & "' AND '" & 動態日期起 & Format(寫入迄月, "00") & "'  " _
                                 & " ORDER BY 其他管理明細進貨.單據年月,印件名稱分類.順序,印件名稱分類.印件分類名稱 "
 
                         Dim sqlcom As New SqlCommand(sqlstr, Sqlcon)
@@ -244,14 +244,15 @@ Partial Public Class F005_產品庫存報表查詢
                     Else
 
 
-                        ' For pass n the range runs from month (n \ 12) + 1 to month (n Mod 12) +
-                        ' 1. Example: n = 0 gives '201301' to '201301'.
+                        ' 寫入年度起 and 寫入年度迄 are 0, so there is one pass, and its range runs from
+                        ' the start year-month to the end year-month. Example: "10211" to "10302"
+                        ' gives '201311' to '201402'.
                         For 寫入年度 = 0 To 寫入年度迄 - 寫入年度起
 
                             sqlstr = "SELECT  * " _
                                 & "FROM  印件名稱分類 INNER JOIN 其他管理明細進貨  ON 印件名稱分類.印件分類名稱 = 其他管理明細進貨.摘要 " _
-                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & CInt(動態日期起) & Format((寫入年度 \ 12) + 1, "00") & "'  " _
-                                 & "AND '" & CInt(動態日期起) & Format((寫入年度 Mod 12) + 1, "00") & "'  " _
+                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & CInt(動態日期起) & Format(CInt(temp起) Mod 100, "00") & "'  " _
+                                 & "AND '" & CInt(動態日期迄) & Format(CInt(temp迄) Mod 100, "00") & "'  " _
                                 & " ORDER BY 其他管理明細進貨.單據年月,印件名稱分類.順序,印件名稱分類.印件分類名稱 "
 
                             Dim sqlcom As New SqlCommand(sqlstr, Sqlcon)
@@ -349,7 +350,7 @@ Partial Public Class F005_產品庫存報表查詢
                         寫入迄月 = CInt(temp迄) Mod 100
                         sqlstr = "SELECT  * " _
                                 & "FROM  印件名稱分類 INNER JOIN 其他管理明細進貨  ON 印件名稱分類.印件分類名稱 = 其他管理明細進貨.摘要 " _
-                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & 動態日期起 & Format((寫入年度 \ 12) + 1, "00") & "' AND '" & 動態日期起 & Format(寫入迄月, "00") & "'  " _
+                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & 動態日期起 & Format(CInt(temp起) Mod 100, "00") & "' AND '" & 動態日期起 & Format(寫入迄月, "00") & "'  " _
                                 & " ORDER BY 其他管理明細進貨.單據年月,印件名稱分類.順序,印件名稱分類.印件分類名稱 "
 
                         Dim sqlcom As New OleDb.OleDbCommand(sqlstr, Sqlcon)
@@ -379,8 +380,8 @@ Partial Public Class F005_產品庫存報表查詢
 
                             sqlstr = "SELECT  * " _
                                 & "FROM  印件名稱分類 INNER JOIN 其他管理明細進貨  ON 印件名稱分類.印件分類名稱 = 其他管理明細進貨.摘要 " _
-                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & CInt(動態日期起) & Format((寫入年度 \ 12) + 1, "00") & "'  " _
-                                & "AND '" & CInt(動態日期起) & Format((寫入年度 Mod 12) + 1, "00") & "'  " _
+                                & "WHERE 其他管理明細進貨.單據年月 BETWEEN '" & CInt(動態日期起) & Format(CInt(temp起) Mod 100, "00") & "'  " _
+                                & "AND '" & CInt(動態日期迄) & Format(CInt(temp迄) Mod 100, "00") & "'  " _
                                 & " ORDER BY 其他管理明細進貨.單據年月,印件名稱分類.順序,印件名稱分類.印件分類名稱 "
 
                             Dim sqlcom As New OleDb.OleDbCommand(sqlstr, Sqlcon)

@@ -191,7 +191,7 @@ Public Class Frm_DeliveryReport2
             End If
             Cursor = Cursors.Default
         Catch e As Exception ' 例外處理
-            Cursor = Cursors.WaitCursor
+            Cursor = Cursors.Default
             ' The exception is not rethrown, so the caller cannot tell a failed report from one
             ' the user closed.
             MsgBox(e.Message + "/載入資料。")
@@ -499,7 +499,7 @@ Public Class Frm_DeliveryReport2
 
             Cursor = Cursors.Default
         Catch e As Exception ' 例外處理
-            Cursor = Cursors.WaitCursor
+            Cursor = Cursors.Default
             MsgBox(e.Message + "/載入資料。")
             Me.Close()
 
@@ -515,13 +515,12 @@ Public Class Frm_DeliveryReport2
 
         Try
             '利用ConnectionString 属性來定義連線字串
+            ' The server, account and password come from the settings that the main program saves
+            ' (SetODBCConn), as for every other query.
             Dim sqlConStringBuilder As SqlConnectionStringBuilder =
-              New SqlConnectionStringBuilder()
-            sqlConStringBuilder.DataSource = "db.example\REPORTDB"
+              New SqlConnectionStringBuilder(PwsSourceString)
             sqlConStringBuilder.IntegratedSecurity = False
             sqlConStringBuilder.ConnectTimeout = 60
-            sqlConStringBuilder.UserID = "reportuser"
-            sqlConStringBuilder.Password = "<password>"
 
             '利用ConnectionString 属性來定義連線字串
             Dim Con = New SqlConnection(sqlConStringBuilder.ConnectionString)
@@ -531,6 +530,7 @@ Public Class Frm_DeliveryReport2
             Dim DA As SqlDataAdapter = New SqlClient.SqlDataAdapter(SQLcmd, Con)
             '建立資料實體 (DataSet)
             Dim DS As DataSet = New DataSet()
+            DA.Fill(DS, TableName)
 
             Dim rptDoc As ReportDocument
             rptDoc = New P001_CrystalReport
@@ -630,6 +630,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                         dtRow("CusotmerName") = NoNull(dr("CusotmerName"))
                         dtRow("ProductName") = NoNull(dr("ProductName"))
                         dtRow("ApplyQuantity") = Val(NoNull(dr("ApplyQuantity")))
+                        dtRow("Unit") = NoNull(dr("Unit"))
                         dtRow("UnitPrice") = Val(NoNull(dr("UnitPrice")))
                         dtRow("SubTotal") = Val(NoNull(dr("SubTotal")))
                         dt.Rows.Add(dtRow)
@@ -673,6 +674,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                         dtRow("CusotmerName") = NoNull(dr("CusotmerName"))
                         dtRow("ProductName") = NoNull(dr("ProductName"))
                         dtRow("ApplyQuantity") = Val(NoNull(dr("ApplyQuantity")))
+                        dtRow("Unit") = NoNull(dr("Unit"))
                         dtRow("UnitPrice") = Val(NoNull(dr("UnitPrice")))
                         dtRow("SubTotal") = Val(NoNull(dr("SubTotal")))
                         dt.Rows.Add(dtRow)
@@ -694,7 +696,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
 
             Cursor = Cursors.Default
         Catch e As Exception ' 例外處理
-            Cursor = Cursors.WaitCursor
+            Cursor = Cursors.Default
             MsgBox(e.Message + "/載入資料。")
             Me.Close()
 
@@ -959,7 +961,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
         Select Case SortString
             Case "品號", "品号"
                 String1 = " Order by ProductNo"
-            Case "客戶料號", "客戶料號"
+            Case "客戶料號", "客户料号"
                 String1 = " Order by CustomerName,MaterialCode"
             Case "客戶", "客户"
                 String1 = " Order by CustomerName,ProductName,MaterialCode"
@@ -996,7 +998,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                 String4 = ""
             End If
             SqlString = "Select D005_ProductManager.* From D005_ProductManager " _
-                & " Where " & String3 & String4 & String2 & " (StockSurplusQuantity > 0 And StockSurplusQuantity Is Not Null) " & String1
+                & " Where " & String3 & String4 & String2 & " (StockSurplusQuantity >= 0 And StockSurplusQuantity Is Not Null) " & String1
         End If
 
 
@@ -1336,7 +1338,7 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
 
             Cursor = Cursors.Default
         Catch e As Exception ' 例外處理
-            Cursor = Cursors.WaitCursor
+            Cursor = Cursors.Default
             MsgBox(e.Message + "/載入資料。")
             Me.Close()
 

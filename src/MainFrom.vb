@@ -256,9 +256,8 @@ Public Class MainFrom
         ' The TOP 7 in the query keeps 項次 at 7 or below. A slot 8 column does not exist.
         While dr.Read()
             項次 = 項次 + 1
-            ' Later slots store Val of the item number, so "00123" is written as "123", while slot
-            ' 1 keeps the text as read.
-            NewRow("印件編號" & 項次) = Val(NoNull(dr("印件編號")))
+            ' Later slots keep the item number as read, as slot 1 does.
+            NewRow("印件編號" & 項次) = NoNull(dr("印件編號"))
             NewRow("品名" & 項次) = NoNull(dr("品名"))
             NewRow("數量" & 項次) = Val(NoNull(dr("請款數量")))
             NewRow("單價" & 項次) = Val(NoNull(dr("單價")))

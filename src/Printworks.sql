@@ -25,4 +25,4 @@ CREATE TABLE D010_PurchaseManagement_Details (PurchaseNo NVARCHAR(20), MaterialN
 CREATE TABLE D011_PurchaseControl_Main (PurchaseControlNo NVARCHAR(20), PurchaseControlDate DATETIME, CreateDate DATETIME, PayingUpMonth NVARCHAR(6), FactoryName NVARCHAR(50), SumTtotal FLOAT, TaxAmount FLOAT, SumPayable FLOAT, ReversesRemainingSum FLOAT);
 CREATE TABLE D011_PurchaseControl_Details (PurchaseControlNo NVARCHAR(20), ItemNo INT, MaterialNo NVARCHAR(20), MaterialName NVARCHAR(100), Quantity FLOAT, Unit NVARCHAR(10), UnitPrice FLOAT, SubTotal FLOAT, Explain NVARCHAR(100));
 CREATE TABLE D013_ProducesGoodsManagement_Main (DeliveryNo NVARCHAR(20), PCreateDate DATETIME, CusotmerName NVARCHAR(50));
-CREATE TABLE D013_ProducesGoodsManagement_Details (DeliveryNo NVARCHAR(20), ProductName NVARCHAR(100), ApplyQuantity FLOAT, UnitPrice FLOAT, SubTotal FLOAT);
+CREATE TABLE D013_ProducesGoodsManagement_Details (DeliveryNo NVARCHAR(20), ProductName NVARCHAR(100), ApplyQuantity FLOAT, Unit NVARCHAR(10), UnitPrice FLOAT, SubTotal FLOAT);

@@ -180,7 +180,7 @@ Module PwsPrint
                 Case "裱工", "裱工"
                     WHEStr = " (EL1.EL11 = '裱工' or EL1.EL11 = '裱工' or EL11.MountPaper=" & CSng(-1) & ") "
                 Case "燙金", "烫金"
-                    WHEStr = "(EL1.EL11 = '燙金' " & " or EL1.EL11 = '烫金光') "
+                    WHEStr = "(EL1.EL11 = '燙金' " & " or EL1.EL11 = '烫金') "
                 Case "刀模", "刀模"
                     WHEStr = "(EL1.EL11 = '刀模' " & " or EL1.EL11 = '刀模') "
                 Case "軋型", "軋盒", "轧型", "轧盒"
@@ -237,6 +237,7 @@ Module PwsPrint
                 End Using
             End If
         Catch ex As Exception
+            MsgBox(ex.Message())
         End Try
     End Sub
     Public Sub Get產品庫存品號清單(ByVal Combox As ComboBox, Optional ByVal FactoryName As String = "")
@@ -275,13 +276,13 @@ Module PwsPrint
                 End Using
             End If
         Catch ex As Exception
+            MsgBox(ex.Message())
         End Try
     End Sub
     ''' <summary>
     ''' TabName and FieldName go straight into the SQL text, so they must be plain table and column
     ''' names. FieldName also reads the result column, so a qualified name like "T.F" fails at
-    ''' dr(FieldName), because the column comes back as "F". Unlike most loaders here, errors are
-    ''' shown.
+    ''' dr(FieldName), because the column comes back as "F". Errors are shown.
     ''' </summary>
     Public Sub 載入單一欄位清單(ByVal Combox As ComboBox, ByVal TabName As String, ByVal FieldName As String)
         Dim SQ As String

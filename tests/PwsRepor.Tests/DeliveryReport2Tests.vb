@@ -16,7 +16,7 @@ Public Class DeliveryReport2Tests
         Execute("INSERT INTO D011_PurchaseControl_Main (PurchaseControlNo, PurchaseControlDate, CreateDate, PayingUpMonth, FactoryName, SumPayable) VALUES ('RC1', '2026-01-06', '2026-01-06', '202601', '甲紙業', 2887.5), ('RC2', '2026-01-14', '2026-01-14', '202601', '乙紙業', 420), ('RC3', '2026-02-04', '2026-02-04', '202602', '甲紙業', 630)")
         Execute("INSERT INTO D011_PurchaseControl_Details (PurchaseControlNo, ItemNo, MaterialNo) VALUES ('RC1', 2, 'M-02'), ('RC1', 1, 'M-01'), ('RC2', 1, 'M-01'), ('RC3', 1, 'M-02')")
         Execute("INSERT INTO D013_ProducesGoodsManagement_Main (DeliveryNo, PCreateDate, CusotmerName) VALUES ('D1', '2026-01-07', '客戶甲'), ('D2', '2026-01-18', '客戶乙'), ('D3', '2026-02-09', '客戶甲')")
-        Execute("INSERT INTO D013_ProducesGoodsManagement_Details (DeliveryNo, ProductName) VALUES ('D1', '型錄'), ('D1', '海報'), ('D2', '傳單'), ('D3', '貼紙')")
+        Execute("INSERT INTO D013_ProducesGoodsManagement_Details (DeliveryNo, ProductName, Unit) VALUES ('D1', '型錄', '本'), ('D1', '海報', '張'), ('D2', '傳單', '張'), ('D3', '貼紙', '張')")
         Execute("INSERT INTO D006_ProductStock_Main (ProductStockNo, CreateDate, StockType) VALUES ('ST1', '2026-01-04', '入庫'), ('ST2', '2026-01-10', '出庫'), ('ST3', '2026-01-15', '退貨'), ('ST4', '2026-01-25', '報廢')")
         Execute("INSERT INTO D006_ProductStock_Details (ProductStockNo, MaterielNo) VALUES ('ST1', 'G-01'), ('ST1', 'G-02'), ('ST2', 'G-01'), ('ST2', 'G-02'), ('ST3', 'G-01'), ('ST4', 'G-03')")
         Execute("INSERT INTO D005_ProductManager (ProductNo, CustomerName, MaterialCode, StockSurplusQuantity) VALUES ('G-01', '客戶甲', 'C-100', 410), ('G-02', '客戶甲', 'C-050', 150), ('G-03', '客戶乙', 'C-300', 0), ('G-04', '客戶乙', 'C-400', 30)")
@@ -89,6 +89,7 @@ Public Class DeliveryReport2Tests
         Dim lines = MaterialReport(Sub(form) form.F007_客戶Combo.Text = "客戶甲", Function(form) form.Command2)
         Assert.Equal("Report P004_CrystalReport", lines(0))
         Assert.Equal({"型錄", "海報"}, Column(lines, "ProductName"))
+        Assert.Equal({"本", "張"}, Column(lines, "Unit"))
     End Sub
 
     <Fact>
@@ -116,10 +117,26 @@ Public Class DeliveryReport2Tests
         lines = MaterialReport(
             Sub(form)
                 form.F007_客戶Combo.Text = "客戶乙"
+                form.F007_含零CheckBox.Checked = True
+            End Sub, Function(form) form.Command4)
+        Assert.Equal({"G-03", "G-04"}, Column(lines, "ProductNo"))
+        lines = MaterialReport(
+            Sub(form)
+                form.F007_客戶Combo.Text = "客戶乙"
                 form.F007_排序Combo.Text = "客戶料號"
                 form.F007_全部CheckBox.Checked = True
             End Sub, Function(form) form.Command4)
         Assert.Equal({"G-04", "G-02", "G-01"}, Column(lines, "ProductNo"))
+    End Sub
+
+    <Fact>
+    Public Sub CreateDataView_ConnectsWithTheSavedSettings_AndShowsAndReturnsTheRows()
+        Dim view As DataView = Nothing
+        Using form As New Frm_DeliveryReport2
+            Dim lines = Shown.Run(Sub() view = form.CreateDataView("SELECT EL112 FROM EL11 ORDER BY EL112", "EL11"))
+            Assert.Equal({"Row EL112=乙紙業", "Row EL112=甲紙業"}, lines.Where(Function(line) line.StartsWith("Row ")))
+        End Using
+        Assert.Equal({"乙紙業", "甲紙業"}, view.Cast(Of DataRowView).Select(Function(row) CStr(row("EL112"))))
     End Sub
 
 End Class

@@ -75,6 +75,7 @@ Public Class F003F004Tests
         Assert.Equal("客戶甲", customerName)
         Assert.Equal(4, SalesDetails("C09", customerName).Count)
         Assert.Equal("", customerName)
+        Assert.Equal({"S01", "S01", "S02"}, SalesDetails("", customerName).Where(Function(line) line.StartsWith("Row ")).Select(Function(line) line.Split("|"c)(0).Substring("Row 銷貨單號=".Length)))
     End Sub
 
 End Class

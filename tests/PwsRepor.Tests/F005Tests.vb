@@ -7,7 +7,7 @@ Public Class F005Tests
         Connect("範例印刷")
         Empty("印件名稱分類", "其他管理明細進貨")
         Execute("INSERT INTO 印件名稱分類 (印件分類名稱, 順序) VALUES ('名片', 3), ('型錄', 1), ('海報', 2)")
-        Execute("INSERT INTO 其他管理明細進貨 (單據年月, 摘要, 數量) VALUES ('202601', '名片', 500), ('202601', '型錄', 100), ('202602', '海報', 50), ('202602', '型錄', 30), ('202602', '型錄', 20), ('202603', '海報', 40), ('202603', '名片', 300), ('202604', '型錄', 9)")
+        Execute("INSERT INTO 其他管理明細進貨 (單據年月, 摘要, 數量) VALUES ('202601', '名片', 500), ('202601', '型錄', 100), ('202602', '海報', 50), ('202602', '型錄', 30), ('202602', '型錄', 20), ('202603', '海報', 40), ('202603', '名片', 300), ('202604', '型錄', 9), ('202512', '名片', 7)")
     End Sub
 
     Private Shared Function Report(ByVal item As String, ByVal startMonth As String, ByVal endMonth As String) As List(Of String)
@@ -41,6 +41,10 @@ Public Class F005Tests
     Public Sub AnnualSummary_ShowsTheYearQueriedWithEachCategorysTotal()
         Assert.Equal("Row 年度=2026|印件名稱1=型錄|數量1=150|印件名稱2=海報|數量2=90|印件名稱3=名片|數量3=800",
                      Report("ToolStripMenuItem2", "11501", "11503").Last())
+        Assert.Equal("Row 年度=2026|印件名稱1=型錄|數量1=50|印件名稱2=海報|數量2=90|印件名稱3=名片|數量3=300",
+                     Report("ToolStripMenuItem2", "11502", "11503").Last())
+        Assert.Equal("Row 年度=2025|印件名稱1=型錄|數量1=150|印件名稱2=海報|數量2=50|印件名稱3=名片|數量3=507",
+                     Report("ToolStripMenuItem2", "11412", "11502").Last())
     End Sub
 
 End Class

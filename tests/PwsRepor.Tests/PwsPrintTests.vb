@@ -25,6 +25,18 @@ Public Class PwsPrintTests
     End Sub
 
     <Fact>
+    Public Sub LoadFactoryNameToComboxa_ListsTheSuppliersOfTheProcess_InEitherSpelling()
+        Connect("範例印刷")
+        Empty("EL1", "EL11")
+        Execute("INSERT INTO EL11 (EL110, EL112) VALUES ('F01', '甲燙金'), ('F02', '乙燙金'), ('F03', '丙印刷')")
+        Execute("INSERT INTO EL1 (EL10, EL11) VALUES ('F01', '燙金'), ('F02', '烫金'), ('F03', '印刷')")
+        Using combo As New ComboBox
+            LoadFactoryNameToComboxa(combo, "烫金")
+            Assert.Equal({"乙燙金", "甲燙金"}, combo.Items.Cast(Of String))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GetLongSet_ReadsTheSettingRowOrGivesTheDefault()
         Connect("範例印刷")
         Empty("系統選項設定")

@@ -38,7 +38,8 @@ Public Module Shown
         For Each pair In report.ParameterValues
             write("Parameter " & pair.Key & "=" & CStr(pair.Value))
         Next
-        For Each row As DataRow In CType(report.DataSource, DataTable).Rows
+        Dim source As Object = report.DataSource
+        For Each row As DataRow In If(TypeOf source Is DataSet, CType(source, DataSet).Tables.Cast(Of DataTable).SelectMany(Function(table) table.Rows.Cast(Of DataRow)), CType(source, DataTable).Rows.Cast(Of DataRow))
             write("Row " & String.Join("|", row.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & If(TypeOf row(c) Is Date, CDate(row(c)).ToString("yyyy-MM-dd"), Convert.ToString(row(c), Globalization.CultureInfo.InvariantCulture)))))
         Next
     End Sub
