@@ -23,9 +23,9 @@ Partial Class F005_產品庫存報表查詢
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.印件名稱月度彙總表ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.印件名稱年度彙總表ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.產出印件數量分類統計表ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.F005_查詢起年月Text = New System.Windows.Forms.TextBox()
         Me.F005_查詢迄年月Text = New System.Windows.Forms.TextBox()
         Me.F005_查詢起日Text = New System.Windows.Forms.TextBox()
@@ -35,26 +35,26 @@ Partial Class F005_產品庫存報表查詢
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1, Me.ToolStripMenuItem2, Me.ToolStripMenuItem3})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.印件名稱月度彙總表ToolStripMenuItem, Me.印件名稱年度彙總表ToolStripMenuItem, Me.產出印件數量分類統計表ToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(580, 24)
         Me.MenuStrip1.TabIndex = 0
         '
-        'ToolStripMenuItem1
+        '印件名稱月度彙總表ToolStripMenuItem
         '
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Text = "印件名稱月度彙總表"
+        Me.印件名稱月度彙總表ToolStripMenuItem.Name = "印件名稱月度彙總表ToolStripMenuItem"
+        Me.印件名稱月度彙總表ToolStripMenuItem.Text = "印件名稱月度彙總表"
         '
-        'ToolStripMenuItem2
+        '印件名稱年度彙總表ToolStripMenuItem
         '
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Text = "印件名稱年度彙總表"
+        Me.印件名稱年度彙總表ToolStripMenuItem.Name = "印件名稱年度彙總表ToolStripMenuItem"
+        Me.印件名稱年度彙總表ToolStripMenuItem.Text = "印件名稱年度彙總表"
         '
-        'ToolStripMenuItem3
+        '產出印件數量分類統計表ToolStripMenuItem
         '
-        Me.ToolStripMenuItem3.Name = "ToolStripMenuItem3"
-        Me.ToolStripMenuItem3.Text = "產出印件數量分類統計表"
+        Me.產出印件數量分類統計表ToolStripMenuItem.Name = "產出印件數量分類統計表ToolStripMenuItem"
+        Me.產出印件數量分類統計表ToolStripMenuItem.Text = "產出印件數量分類統計表"
         '
         'F005_查詢起年月Text
         '
@@ -103,9 +103,9 @@ Partial Class F005_產品庫存報表查詢
 
     End Sub
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 印件名稱月度彙總表ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 印件名稱年度彙總表ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 產出印件數量分類統計表ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents F005_查詢起年月Text As System.Windows.Forms.TextBox
     Friend WithEvents F005_查詢迄年月Text As System.Windows.Forms.TextBox
     Friend WithEvents F005_查詢起日Text As System.Windows.Forms.TextBox

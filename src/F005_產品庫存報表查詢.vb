@@ -21,7 +21,7 @@ Partial Public Class F005_產品庫存報表查詢
     End Sub
 
 
-    Private Sub ToolStripMenuItem3_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
+    Private Sub 產出印件數量分類統計表ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 產出印件數量分類統計表ToolStripMenuItem.Click
         Dim 查詢起月, 查詢迄月 As String
 
         查詢起月 = F005_查詢起年月Text.Text.Trim
@@ -108,7 +108,7 @@ Partial Public Class F005_產品庫存報表查詢
         End Try
     End Sub
 
-    Private Sub 印件名稱年度彙總表ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub 印件名稱年度彙總表ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 印件名稱年度彙總表ToolStripMenuItem.Click
 
         Dim 查詢起月, 查詢迄月 As String
 
@@ -425,7 +425,7 @@ Partial Public Class F005_產品庫存報表查詢
     ''' <summary>
     ''' The monthly summary menu item runs 續碼總表.
     ''' </summary>
-    Private Sub 印件名稱月度彙總表ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+    Private Sub 印件名稱月度彙總表ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 印件名稱月度彙總表ToolStripMenuItem.Click
 
         Dim 查詢起月, 查詢迄月 As String
 

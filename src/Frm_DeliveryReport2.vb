@@ -11,7 +11,7 @@ Imports System.Drawing.Printing
 ''' </summary>
 Public Class Frm_DeliveryReport2
 
-    Private Sub Form4_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_DeliveryReport2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
     End Sub
 

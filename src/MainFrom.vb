@@ -21,7 +21,7 @@ Public Class MainFrom
     ''' and 007 then exit the application. Code 010 uses Show, so it returns at once. Unknown codes
     ''' only show a message.
     ''' </summary>
-    Private Sub MainFrom_LoadExtracted(ByVal ComArray() As String)
+    Private Sub OpenReport(ByVal ComArray() As String)
         Select Case ComArray(3)
             Case "001"
                 F001_採購日報表.ShowDialog()
@@ -126,7 +126,7 @@ Public Class MainFrom
             GetCompanyInfo()
             Cursor = Cursors.WaitCursor
 
-            MainFrom_LoadExtracted(ComArray)
+            OpenReport(ComArray)
 
             Me.Cursor = Cursors.Default
             ' Reached only after a modal report form has closed, or at once for code 010.

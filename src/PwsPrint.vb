@@ -14,7 +14,7 @@ Module PwsPrint
     Public SqlVerFlag As Boolean = False
     Public CompanyNameE As String
     Public CompanyAddres As String
-    Public CompanyTe As String
+    Public CompanyTel As String
     Public CompanyFax As String
     Public CompanyPersonInCharge As String
     Public CompanyNo As String
@@ -41,11 +41,11 @@ Module PwsPrint
         ' calls shows its own message and yields "".
         CompanyNameE = GetLongSet("CompanyNameE", "Sample Printing Ltd.", 1)
         CompanyAddres = GetLongSet("CompanyAddres", "台北市範例路1號", 1)
-        CompanyTe = GetLongSet("CompanyTel", "02-12345678", 1)
+        CompanyTel = GetLongSet("CompanyTel", "02-12345678", 1)
         CompanyFax = GetLongSet("CompanyFax", "02-87654321", 1)
         CompanyPersonInCharge = GetLongSet("CompanyMan", "", 1)
         CompanyNo = GetLongSet("CompanyNo", "12345678", 1)
-        AddressTel = CompanyAddres & " " & CompanyTe
+        AddressTel = CompanyAddres & " " & CompanyTel
     End Sub
 
     ''' <summary>
@@ -64,7 +64,7 @@ Module PwsPrint
     ''' Only the first row is read. LorS 0 returns column 值 and any other value returns 備用. A DBNull
     ''' value becomes "" through ToString.
     ''' </summary>
-    Private Function GetLongSetExtracted(ByVal LorS As Integer, ByVal dr As Object, ByVal Fdef As String) As String
+    Private Function ReadLongSet(ByVal LorS As Integer, ByVal dr As Object, ByVal Fdef As String) As String
         If dr.Read Then
             Select Case LorS
                 Case 0
@@ -93,7 +93,7 @@ Module PwsPrint
                     Cmd.ExecuteNonQuery()
                     Dim dr As SqlDataReader = Cmd.ExecuteReader
                     ' Returning inside Using closes the connection, which also ends the reader.
-                    Return GetLongSetExtracted(LorS, dr, Fdef)
+                    Return ReadLongSet(LorS, dr, Fdef)
                 End Using
             Else
                 Dim scb As OleDbConnectionStringBuilder = New OleDbConnectionStringBuilder
@@ -106,7 +106,7 @@ Module PwsPrint
                     Dim Cmd As OleDbCommand = New OleDbCommand(SQ, CON1)
                     Cmd.Parameters.AddWithValue("@fname", fname)
                     Dim dr As OleDbDataReader = Cmd.ExecuteReader
-                    Return GetLongSetExtracted(LorS, dr, Fdef)
+                    Return ReadLongSet(LorS, dr, Fdef)
                 End Using
 
             End If

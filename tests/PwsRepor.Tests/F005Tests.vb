@@ -26,7 +26,7 @@ Public Class F005Tests
                       "Row 年月=202601|印件名稱=型錄|數量=100", "Row 年月=202601|印件名稱=名片|數量=500",
                       "Row 年月=202602|印件名稱=型錄|數量=30", "Row 年月=202602|印件名稱=型錄|數量=20", "Row 年月=202602|印件名稱=海報|數量=50",
                       "Row 年月=202603|印件名稱=海報|數量=40", "Row 年月=202603|印件名稱=名片|數量=300"},
-                     Report("ToolStripMenuItem3", "202601", "202603"))
+                     Report("產出印件數量分類統計表ToolStripMenuItem", "202601", "202603"))
     End Sub
 
     <Fact>
@@ -34,17 +34,17 @@ Public Class F005Tests
         Assert.Equal({"Row 年月=202601|印件名稱1=型錄|數量1=100|印件名稱2=|數量2=0|印件名稱3=名片|數量3=500",
                       "Row 年月=202602|印件名稱1=型錄|數量1=50|印件名稱2=海報|數量2=50|印件名稱3=|數量3=0",
                       "Row 年月=202603|印件名稱1=|數量1=0|印件名稱2=海報|數量2=40|印件名稱3=名片|數量3=300"},
-                     Report("ToolStripMenuItem1", "202601", "202603").Where(Function(line) line.StartsWith("Row")))
+                     Report("印件名稱月度彙總表ToolStripMenuItem", "202601", "202603").Where(Function(line) line.StartsWith("Row")))
     End Sub
 
     <Fact>
     Public Sub AnnualSummary_ShowsTheYearQueriedWithEachCategorysTotal()
         Assert.Equal("Row 年度=2026|印件名稱1=型錄|數量1=150|印件名稱2=海報|數量2=90|印件名稱3=名片|數量3=800",
-                     Report("ToolStripMenuItem2", "11501", "11503").Last())
+                     Report("印件名稱年度彙總表ToolStripMenuItem", "11501", "11503").Last())
         Assert.Equal("Row 年度=2026|印件名稱1=型錄|數量1=50|印件名稱2=海報|數量2=90|印件名稱3=名片|數量3=300",
-                     Report("ToolStripMenuItem2", "11502", "11503").Last())
+                     Report("印件名稱年度彙總表ToolStripMenuItem", "11502", "11503").Last())
         Assert.Equal("Row 年度=2025|印件名稱1=型錄|數量1=150|印件名稱2=海報|數量2=50|印件名稱3=名片|數量3=507",
-                     Report("ToolStripMenuItem2", "11412", "11502").Last())
+                     Report("印件名稱年度彙總表ToolStripMenuItem", "11412", "11502").Last())
     End Sub
 
 End Class
