@@ -24,8 +24,6 @@ Partial Public Class F003_進貨報表查詢
     ''' </summary>
     Private Sub F003_採購明細表(ByVal 查詢起日 As String, ByVal 查詢迄日 As String)
         Dim sqlstr As String
-        Dim 合計 As Double
-        Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("採購明細報表")
         Dim Column1 As DataColumn
 

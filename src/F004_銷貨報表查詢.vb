@@ -31,8 +31,6 @@ Partial Public Class F004_銷貨報表查詢
     ''' </summary>
     Private Sub F004_銷貨明細表(ByVal 查詢起日 As String, ByVal 查詢迄日 As String, ByVal 客戶代碼 As String)
         Dim sqlstr As String
-        Dim 合計 As Double
-        Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("銷貨明細報表")
         Dim Column1 As DataColumn
 

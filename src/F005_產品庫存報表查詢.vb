@@ -35,8 +35,6 @@ Partial Public Class F005_產品庫存報表查詢
     ''' </summary>
     Private Sub 產出印件數量分類統計表(ByVal 查詢起月 As String, ByVal 查詢迄月 As String)
         Dim sqlstr As String
-        Dim 合計 As Double
-        Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件數量分類統計")
         Dim Column1 As DataColumn
 
@@ -123,10 +121,7 @@ Partial Public Class F005_產品庫存報表查詢
     ''' </summary>
     Private Sub 產出印件名稱年度彙總表(ByVal 查詢起月 As String, ByVal 查詢迄月 As String)
         Dim sqlstr As String
-        Dim 合計 As Double
         Dim 印件項次 As Int16 = 0
-        Dim TmpStr As String
-        Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件年度彙總表")
         Dim Column1 As DataColumn
 
@@ -149,7 +144,6 @@ Partial Public Class F005_產品庫存報表查詢
                 Using Sqlcon As New SqlConnection(PwsSourceString)
                     Sqlcon.Open()
 
-                    Dim dr As DataRow
                     Dim dr_count As Integer
                     Dim 動態日期起, 動態日期迄, temp起, temp迄 As String
                     Dim 寫入年度起年 As Integer
@@ -297,7 +291,6 @@ Partial Public Class F005_產品庫存報表查詢
                 Using Sqlcon As OleDb.OleDbConnection = New OleDb.OleDbConnection(DBcn.ConnectionString)
                     Sqlcon.Open()
 
-                    Dim dr As DataRow
                     Dim dr_count As Integer
                     Dim 動態日期起, 動態日期迄, temp起, temp迄 As String
                     Dim 寫入年度起年 As Integer
@@ -442,10 +435,7 @@ Partial Public Class F005_產品庫存報表查詢
     ''' </summary>
     Private Sub 續碼總表(ByVal 查詢起月 As String, ByVal 查詢迄月 As String)
         Dim sqlstr As String
-        Dim 合計 As Double
         Dim 印件項次 As Int16 = 0
-        Dim TmpStr As String
-        Dim 資料行數 As Integer
         Dim DataTable1 As New DataTable("產出印件彙總表")
         Dim Column1 As DataColumn
 
@@ -466,13 +456,8 @@ Partial Public Class F005_產品庫存報表查詢
                 Using Sqlcon As New SqlConnection(PwsSourceString)
                     Sqlcon.Open()
 
-                    Dim dr As DataRow
                     Dim dr_count As Integer
-                    Dim 寫入年月, 動態日期, temp起, temp迄 As String
-                    Dim 寫入年度起年 As Integer
-                    Dim 寫入年度迄年 As Integer
-                    Dim 寫入年度 As Integer
-                    Dim 寫入年度迄 As Integer
+                    Dim 動態日期, temp起, temp迄 As String
                     Dim ReadString As String
 
                     temp起 = 查詢起月
@@ -525,13 +510,8 @@ Partial Public Class F005_產品庫存報表查詢
                 Using Sqlcon As OleDb.OleDbConnection = New OleDb.OleDbConnection(DBcn.ConnectionString)
                     Sqlcon.Open()
 
-                    Dim dr As DataRow
                     Dim dr_count As Integer
-                    Dim 寫入年月, 動態日期, temp起, temp迄 As String
-                    Dim 寫入年度起年 As Integer
-                    Dim 寫入年度迄年 As Integer
-                    Dim 寫入年度 As Integer
-                    Dim 寫入年度迄 As Integer
+                    Dim 動態日期, temp起, temp迄 As String
                     Dim ReadString As String
 
                     temp起 = 查詢起月

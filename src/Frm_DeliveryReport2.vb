@@ -24,26 +24,12 @@ Public Class Frm_DeliveryReport2
     ''' </summary>
     Public Sub 列印採購未交明細表(ByVal D1 As String, ByVal d2 As String, ByVal FactoryName As String)
         Dim SqButtonSelect As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3 As String
-        Dim MySelection As String
         Dim String4 As String = ""
-        Dim SqlString1 As String
-        String1 = ""
-        String2 = ""
-        String3 = ""
-        SortString = ""
         String4 = ""
-        MySelection = ""
 
         RowNum = 0
-        SortString = ""
 
         Cursor = Cursors.WaitCursor
         Dim dt As New DataTable("採購日報表")
@@ -107,7 +93,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("MaterialNo") = NoNull(dr("MaterialNo"))
@@ -163,7 +148,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("MaterialNo") = NoNull(dr("MaterialNo"))
@@ -204,26 +188,12 @@ Public Class Frm_DeliveryReport2
     ''' </summary>
     Public Sub 顯示採購日報表(ByVal D1 As String, ByVal d2 As String, ByVal FactoryName As String)
         Dim SqButtonSelect As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3 As String
-        Dim MySelection As String
         Dim String4 As String = ""
-        Dim SqlString1 As String
-        String1 = ""
-        String2 = ""
-        String3 = ""
-        SortString = ""
         String4 = ""
-        MySelection = ""
 
         RowNum = 0
-        SortString = ""
 
         Cursor = Cursors.WaitCursor
 
@@ -271,7 +241,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("MaterialNo") = NoNull(dr("MaterialNo"))
@@ -315,7 +284,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("MaterialNo") = NoNull(dr("MaterialNo"))
@@ -356,24 +324,11 @@ Public Class Frm_DeliveryReport2
     ''' </summary>
     Public Sub 列印進貨明細表(ByVal D1 As String, ByVal d2 As String, ByVal FactoryName As String)
         Dim SqButtonSelect As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3 As String
-        Dim MySelection As String
         Dim String4 As String = ""
-        Dim SqlString1 As String
-        String1 = ""
-        String2 = ""
-        String3 = ""
-        SortString = ""
         String4 = ""
         RowNum = 0
-        SortString = ""
 
         Cursor = Cursors.WaitCursor
 
@@ -422,7 +377,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("PurchaseControlNo1") = NoNull(dr("PurchaseControlNo1"))
@@ -469,7 +423,6 @@ Public Class Frm_DeliveryReport2
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("PurchaseControlNo1") = NoNull(dr("PurchaseControlNo1"))
@@ -553,22 +506,10 @@ Public Class Frm_DeliveryReport2
     ''' </summary>
     Public Sub 列印銷貨明細表(ByVal D1 As String, ByVal d2 As String, ByVal FactoryName As String)
         Dim SqButtonSelect As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3 As String
-        Dim MySelection As String
         Dim String4 As String = ""
-        Dim SqlString1 As String
 
-        String1 = ""
-        String2 = ""
-        String3 = ""
-        SortString = ""
         String4 = ""
         RowNum = 0
 
@@ -622,7 +563,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("DeliveryNo") = NoNull(dr("DeliveryNo1"))
@@ -666,7 +606,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("DeliveryNo") = NoNull(dr("DeliveryNo1"))
@@ -710,26 +649,14 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
     ''' </summary>
     Public Sub 列印產品出入庫報表(ByVal D1 As String, ByVal d2 As String, ByVal StockType As String, ByVal P1 As String, ByVal P2 As String, ByVal FunctionA As Integer)
         Dim SqlString As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3, String4 As String
-        Dim MySelection As String
-        Dim SqlString1 As String
+        Dim String3, String4 As String
 
-        String1 = ""
-        String2 = ""
         String3 = ""
-        SortString = ""
         String4 = ""
-        MySelection = ""
 
         RowNum = 0
-        SortString = ""
 
         Cursor = Cursors.WaitCursor
 
@@ -818,7 +745,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("StockType") = NoNull(dr("StockType"))
@@ -872,7 +798,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("StockType") = NoNull(dr("StockType"))
@@ -922,22 +847,14 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
     ''' </summary>
     Public Sub 列印產品庫存餘額表(ByVal CustomerName As String, ByVal PNo1 As String, ByVal PNo2 As String, ByVal SortString As String, ByVal IncZo As Boolean, ByVal FunctionA As Integer)
         Dim SqlString As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim String1, String2, String3, String4, String5 As String
-        Dim MySelection As String
-        Dim SqlString1 As String
+        Dim String1, String2, String3, String4 As String
 
         String1 = ""
         String2 = ""
         String3 = ""
         String4 = ""
-        String5 = ""
-        MySelection = ""
 
         RowNum = 0
 
@@ -1022,7 +939,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ProductNo") = NoNull(dr("ProductNo"))
                         dtRow("ProductType") = NoNull(dr("ProductType"))
@@ -1073,7 +989,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ProductNo") = NoNull(dr("ProductNo"))
                         dtRow("ProductType") = NoNull(dr("ProductType"))
@@ -1122,28 +1037,13 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
     Public Sub 列印應付明細表(ByVal D1 As String, ByVal d2 As String, ByVal FactoryName As String)
         Dim SqButtonSelect As String
         Dim SqButtonSelect1 As String
-        Dim TextBox14_Text As String = ""
-        Dim TextBox13_Text As String = ""
-        Dim rpt As New ReportDocument
         Dim rptDoc As ReportDocument
-        Dim SqlItem As String
         Dim RowNum As Integer = 0
-        Dim SortString As String
-        Dim String1, String2, String3, String4 As String
-        Dim MySelection As String
-        Dim String5 As String = ""
-        Dim SqlString1 As String
+        Dim String4 As String
 
-        String1 = ""
-        String2 = ""
-        String3 = ""
-        SortString = ""
         String4 = ""
-        String5 = ""
-        MySelection = ""
 
         RowNum = 0
-        SortString = ""
 
         Cursor = Cursors.WaitCursor
 
@@ -1197,7 +1097,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
 
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("PurchaseControlNo1") = NoNull(dr("PurchaseControlNo"))
@@ -1227,7 +1126,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                             Dim dtRow1 As DataRow
                             While dr1.Read()
                                 dtRow1 = dt.NewRow()
-                                dt.NewRow()
                                 RowNum += 1
                                 dtRow1("ItemNo") = RowNum
                                 ' A blank number and date mark this row as a detail line belonging
@@ -1277,7 +1175,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                     Dim dtRow As DataRow
                     While dr.Read()
                         dtRow = dt.NewRow()
-                        dt.NewRow()
                         RowNum += 1
                         dtRow("ItemNo") = RowNum
                         dtRow("PurchaseControlNo1") = NoNull(dr("PurchaseControlNo"))
@@ -1304,7 +1201,6 @@ String4 & "Order By D013_ProducesGoodsManagement_Main.CusotmerName"
                             Dim dtRow1 As DataRow
                             While dr1.Read()
                                 dtRow1 = dt.NewRow()
-                                dt.NewRow()
                                 RowNum += 1
                                 dtRow1("ItemNo") = RowNum
                                 dtRow1("PurchaseControlNo1") = ""

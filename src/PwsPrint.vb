@@ -155,20 +155,17 @@ Module PwsPrint
         ' "all" is compared case-sensitively. CheckStr is always "" here, so this lists every EL11
         ' row.
         If FactoryName = "all" Or FactoryName = "" Then
-            Select Case 0
-                Case 0
-                    SQ = "Select EL11.el111,el11.el112 From EL11 " & CheckStr & " Order by el112"
-            End Select
+            SQ = "Select EL11.el111,el11.el112 From EL11 " & CheckStr & " Order by el112"
         Else
             Select Case Trim(FactoryName)
                 Case "製稿", "制稿"
                     WHEStr = "(EL1.EL11 = '製稿' " & " or EL1.EL11 = '制稿') "
 
                 Case "印前", "印前"
-                    ' CSng(-1) concatenates as "-1", the value Access stores for a true Yes/No
-                    ' field. The flag columns here therefore also pull in suppliers whose flag is
-                    ' set, whatever their EL11 text.
-                    WHEStr = "(EL1.EL11 = '印前' or EL1.EL11 = '設計' or EL1.EL11 = '製稿' or EL1.EL11 = '完稿' or EL1.EL11 = '攝影' or EL1.EL11 = '分色' or EL1.EL11 = '製版' or EL1.EL11 = '印前' or EL1.EL11 = '设计' or EL1.EL11 = '制稿' or EL1.EL11 = '完稿' or EL1.EL11 = '摄影' or EL1.EL11 = '分色' or EL1.EL11 = '制版' or EL11.BeforePrint=" & CSng(-1) & ") "
+                    ' -1 is the value Access stores for a true Yes/No field. The flag
+                    ' columns here therefore also pull in suppliers whose flag is set, whatever
+                    ' their EL11 text.
+                    WHEStr = "(EL1.EL11 = '印前' or EL1.EL11 = '設計' or EL1.EL11 = '製稿' or EL1.EL11 = '完稿' or EL1.EL11 = '攝影' or EL1.EL11 = '分色' or EL1.EL11 = '製版' or EL1.EL11 = '印前' or EL1.EL11 = '设计' or EL1.EL11 = '制稿' or EL1.EL11 = '完稿' or EL1.EL11 = '摄影' or EL1.EL11 = '分色' or EL1.EL11 = '制版' or EL11.BeforePrint=-1) "
                 Case "製版", "制版"
                     WHEStr = "(EL1.EL11 = '製版' " & " or EL1.EL11 = '制版') "
                 Case "印刷", "印刷"
@@ -176,19 +173,19 @@ Module PwsPrint
                 Case "上光", "上光"
                     WHEStr = "(EL1.EL11 = '上光' " & " or EL1.EL11 = '上光') "
                 Case "裱紙", "對錶", "裱纸", "对表"
-                    WHEStr = " (EL1.EL11 = '裱紙' or EL1.EL11 = '對裱' or EL1.EL11 = '裱纸' or EL1.EL11 = '对裱' or EL11.MountPaper=" & CSng(-1) & ") "
+                    WHEStr = " (EL1.EL11 = '裱紙' or EL1.EL11 = '對裱' or EL1.EL11 = '裱纸' or EL1.EL11 = '对裱' or EL11.MountPaper=-1) "
                 Case "裱工", "裱工"
-                    WHEStr = " (EL1.EL11 = '裱工' or EL1.EL11 = '裱工' or EL11.MountPaper=" & CSng(-1) & ") "
+                    WHEStr = " (EL1.EL11 = '裱工' or EL1.EL11 = '裱工' or EL11.MountPaper=-1) "
                 Case "燙金", "烫金"
                     WHEStr = "(EL1.EL11 = '燙金' " & " or EL1.EL11 = '烫金') "
                 Case "刀模", "刀模"
                     WHEStr = "(EL1.EL11 = '刀模' " & " or EL1.EL11 = '刀模') "
                 Case "軋型", "軋盒", "轧型", "轧盒"
-                    WHEStr = " (EL1.EL11 = '軋盒' or EL1.EL11 = '軋型' or EL1.EL11 = '轧盒' or EL1.EL11 = '轧型' or EL11.Cutting=" & CSng(-1) & ") "
+                    WHEStr = " (EL1.EL11 = '軋盒' or EL1.EL11 = '軋型' or EL1.EL11 = '轧盒' or EL1.EL11 = '轧型' or EL11.Cutting=-1) "
                 Case "用紙", "紙行", "紙張", "紙廠", "用紙", "紙行", "紙張", "紙廠"
-                    WHEStr = " (EL1.EL11 = '用紙' or EL1.EL11 = 'Paper' or EL1.EL11 = '紙張' or EL1.EL11 = '紙廠' or EL1.EL11 = '用纸' or EL1.EL11 = 'Paper' or EL1.EL11 = '纸张' or EL1.EL11 = '纸厂' or EL11.Paper=" & CSng(-1) & ") "
+                    WHEStr = " (EL1.EL11 = '用紙' or EL1.EL11 = 'Paper' or EL1.EL11 = '紙張' or EL1.EL11 = '紙廠' or EL1.EL11 = '用纸' or EL1.EL11 = 'Paper' or EL1.EL11 = '纸张' or EL1.EL11 = '纸厂' or EL11.Paper=-1) "
                 Case "糊盒", "貼糊", "糊盒", "贴糊"
-                    WHEStr = " (EL1.EL11 = '軋盒' or EL1.EL11 = '軋型' or EL1.EL11 = '糊盒' or EL1.EL11 = '轧盒' or EL1.EL11 = '轧型' or EL1.EL11 = '糊盒' or EL11.Pest=" & CSng(-1) & ") "
+                    WHEStr = " (EL1.EL11 = '軋盒' or EL1.EL11 = '軋型' or EL1.EL11 = '糊盒' or EL1.EL11 = '轧盒' or EL1.EL11 = '轧型' or EL1.EL11 = '糊盒' or EL11.Pest=-1) "
 
                 Case "裝訂", "裝裁", "装订", "装裁"
                     WHEStr = " (EL1.EL11 = '裝訂' or EL1.EL11 = '裝裁' or  EL1.EL11 = '装订' or EL1.EL11 = '装裁' or EL11.binding=-1) "
@@ -606,30 +603,25 @@ Module PwsPrint
     End Function
 
     ''' <summary>
-    ''' Every branch sets shouldReturn to True, so the caller always returns right after this call.
     ''' The result is True only when a non-blank 客戶全銜 is found. Otherwise the title falls back to Ft
     ''' and the tax number to "". The message appears only when no customer row exists, not when the
     ''' title is blank.
     ''' </summary>
-    Private Function Get_客戶全銜取得資料(ByVal Ft As String, ByRef T客戶全銜 As String, ByRef T客戶統編 As String, ByVal dr As Object, ByRef shouldReturn As Boolean) As Boolean
-        shouldReturn = False
+    Private Function Get_客戶全銜取得資料(ByVal Ft As String, ByRef T客戶全銜 As String, ByRef T客戶統編 As String, ByVal dr As Object) As Boolean
         If dr.Read() Then
             T客戶全銜 = NoNull(dr("客戶全銜"))
             T客戶統編 = NoNull(dr("統一編號"))
             If T客戶全銜 <> "" Then
-                shouldReturn = True
                 Return True
             Else
                 T客戶全銜 = Ft
                 T客戶統編 = ""
-                shouldReturn = True
                 Return False
             End If
         Else
             T客戶全銜 = Ft
             T客戶統編 = ""
             MsgBox("無客戶資料")
-            shouldReturn = True
             Return False
         End If
     End Function
@@ -649,13 +641,7 @@ Module PwsPrint
                     Cmd.Parameters.AddWithValue("@Ft", Ft)
                     Cmd.ExecuteNonQuery()
                     Dim dr As SqlDataReader = Cmd.ExecuteReader
-                    Dim shouldReturn As Boolean
-                    Dim returnValue As Boolean = Get_客戶全銜取得資料(Ft, T客戶全銜, T客戶統編, dr, shouldReturn)
-                    If shouldReturn Then
-                        Return returnValue
-                    End If
-                    Con.Close()
-                    dr = Nothing
+                    Return Get_客戶全銜取得資料(Ft, T客戶全銜, T客戶統編, dr)
                 End Using
             Else
                 Dim scb As OleDbConnectionStringBuilder = New OleDbConnectionStringBuilder
@@ -666,13 +652,7 @@ Module PwsPrint
                     Dim Cmd As OleDbCommand = New OleDbCommand(SQ, Con)
                     Cmd.Parameters.AddWithValue("@Ft", Ft)
                     Dim dr As OleDbDataReader = Cmd.ExecuteReader
-                    Dim shouldReturn As Boolean
-                    Dim returnValue As Boolean = Get_客戶全銜取得資料(Ft, T客戶全銜, T客戶統編, dr, shouldReturn)
-                    If shouldReturn Then
-                        Return returnValue
-                    End If
-                    Con.Close()
-                    dr = Nothing
+                    Return Get_客戶全銜取得資料(Ft, T客戶全銜, T客戶統編, dr)
                 End Using
             End If
         Catch ex As Exception
