@@ -1,7 +1,7 @@
 Imports PwsRepor
 
 ''' <summary>
-''' The reports of Frm_DeliveryReport2 (J001, J007a-d, J009, J015), through the buttons of their
+''' The reports of Frm_DeliveryReport2 (codes 001, 007, 009 and 015), through the buttons of their
 ''' forms; the watcher closes the modal viewer and reads what it shows.
 ''' </summary>
 Public Class DeliveryReport2Tests

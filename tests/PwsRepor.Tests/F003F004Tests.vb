@@ -1,6 +1,6 @@
 Imports PwsRepor
 
-''' <summary>Purchase detail report (J003) and sales detail report (J004), through their forms.</summary>
+''' <summary>Purchase detail report (003) and sales detail report (004), through their forms.</summary>
 Public Class F003F004Tests
 
     Public Sub New()

@@ -1,6 +1,6 @@
 Imports PwsRepor
 
-''' <summary>The three print-item reports of 005 (J005a, J005b, J005c), through the form's menu.</summary>
+''' <summary>The three print-item reports of 005 through the form's menu.</summary>
 Public Class F005Tests
 
     Public Sub New()

@@ -1,6 +1,6 @@
 Imports PwsRepor
 
-''' <summary>The query forms F010 (J010), F014 (J014), F018 (J018) and F019 (J019).</summary>
+''' <summary>The query forms F010, F014, F018 and F019.</summary>
 Public Class QueryFormTests
 
     Public Sub New()

@@ -1,4 +1,4 @@
-''' <summary>The start (L1) and the delivery note (J011), each in a process of its own.</summary>
+''' <summary>The start and the delivery note (011), each in a process of its own.</summary>
 Public Class StartTests
 
     Public Sub New()
